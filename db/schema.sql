@@ -44,7 +44,7 @@ CREATE TABLE hospital_settings (
     appointmentmode integer NOT NULL
 );
 
--- apbk_ptno is null for a patient not yet registered; apbk_status S: scheduled
+-- apbk_ptno is null for a patient not yet registered; apbk_status S: scheduled; pun_slno: the portal user who booked
 CREATE TABLE appointment_bookings (
     apbk_slno varchar(20) NOT NULL,
     mh_code varchar(10) NOT NULL,
@@ -58,5 +58,6 @@ CREATE TABLE appointment_bookings (
     apbk_appfrom timestamp,
     apbk_apptoken integer,
     apbk_status char(1) NOT NULL,
+    pun_slno integer REFERENCES portal_users,
     PRIMARY KEY (apbk_slno, mh_code)
 );

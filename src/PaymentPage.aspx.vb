@@ -67,7 +67,7 @@ Public Class PP_PaymentPage
 
         If Not IsNothing(Request("tx")) Then bkslno = Request("tx")
         If Not IsNothing(Request("hc")) Then hosCode = Request("hc")
-        If Not IsNothing(Request("pu")) Then PunSlno = Request("pu").Trim
+        PunSlno = Session("PunSlno").ToString.Trim
         ViewState("Bkslno") = bkslno
         ViewState("MhCode") = hosCode
         ViewState("PunSlno") = PunSlno
@@ -81,7 +81,7 @@ Public Class PP_PaymentPage
         Dim psource As New PortalUserBLL
         Dim DtTable As DataTable = psource.UserDetails(Val(PunSlno))
 
-        Dim dt As DataTable = New AppointmentBLL().GetAppointmentInfo(bkslno, hosCode, "", "S")
+        Dim dt As DataTable = New AppointmentBLL().GetAppointmentInfo(bkslno, hosCode, PunSlno, "S")
         Dim hospitalSettings As New HospitalSettingsDto
         Dim settings As New SettingsBLL()
         hospitalSettings = settings.GetHospitalSettings()
@@ -95,7 +95,7 @@ Public Class PP_PaymentPage
         Dim PortalBll2 As New PortalUserBLL
         Dim GateTable2 As DataTable = PortalBll2.GetPortalSettings(hosCode)
         If GateTable2.Rows.Count > 0 Then
-            If Not IsNothing(GateTable2.Rows(0)("PSN_APPAMOUNT")) Then
+            If Not IsDBNull(GateTable2.Rows(0)("PSN_APPAMOUNT")) Then
                 Amount = FormatNumber(GateTable2.Rows(0)("PSN_APPAMOUNT"), 2, , , TriState.False)
             Else
                 Amount = ""
@@ -103,7 +103,7 @@ Public Class PP_PaymentPage
         End If
 
         Dim RegAmt As Integer = 0
-        If Not IsDBNull(dt.Rows(0)("ApBk_PtNo")) Then
+        If dt.Rows.Count > 0 AndAlso Amount <> "" AndAlso Not IsDBNull(dt.Rows(0)("ApBk_PtNo")) Then
             If Not IsDBNull(GateTable2.Rows(0)("PSC_REGCODE")) Then
                 RegAmt = Val(GateTable2.Rows(0)("PSN_REGFEE"))
             End If
@@ -121,6 +121,7 @@ Public Class PP_PaymentPage
             If Not IsDBNull(dt.Rows(0)("Dob")) Then
                 _genFun.ConvertToDate(_genFun.GetDateString(dt.Rows(0)("Dob"), "dd/MM/yyyy"), dob, "dd/MM/yyyy")
                 Age = DateDiff(DateInterval.Year, dob, Date.Now.Date)
+                If dob.AddYears(Age) > Date.Now.Date Then Age -= 1
                 PatientAge = CStr(Age) + "Y"
             Else
                 PatientAge = ""
@@ -351,6 +352,7 @@ Public Class PP_PaymentPage
 
         Catch ex As Exception
             _genFun.AddToLogFile("Method : " & System.Reflection.MethodInfo.GetCurrentMethod().Name & " , Exception: " & ex.Message() & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl(), ex, "", "")
+            _genFun.RunScript(Me, "alert('The payment could not be started. Please try again.');", True)
         End Try
     End Sub
 

@@ -14,9 +14,9 @@ Public Class PageTests
         Return New HttpClient(New HttpClientHandler With {.CookieContainer = New CookieContainer()}) With {.BaseAddress = New Uri(Site)}
     End Function
 
-    Private Shared Function GetPage(ByVal client As HttpClient, ByVal bookingNo As String) As String
+    Private Shared Function GetPage(ByVal client As HttpClient, ByVal bookingNo As String, Optional ByVal signedInUser As String = "7") As String
         Dim returnUrl As String = String.Format(PagePath, bookingNo)
-        Return client.GetStringAsync("/stubs/SignIn.ashx?pu=7&ReturnUrl=" & Uri.EscapeDataString(returnUrl)).Result
+        Return client.GetStringAsync("/stubs/SignIn.ashx?pu=" & signedInUser & "&ReturnUrl=" & Uri.EscapeDataString(returnUrl)).Result
     End Function
 
     ' The page's text, without tags and with its white space collapsed
@@ -27,7 +27,7 @@ Public Class PageTests
     <Fact>
     Public Sub ShowsTheBookingToASignedInUser()
         Dim page As String = Text(GetPage(SignedInClient(), "1001"))
-        Dim age As Integer = Date.Today.Year - 1980
+        Dim age As Integer = Date.Today.Year - 1980 - If(Date.Today < New Date(Date.Today.Year, 3, 15), 1, 0)
         Assert.Contains("Ravi Kumar " & age & "Y / Male 12 Mg Road, Kochi 9876543210 ravi.kumar@example.com ", page)
         Assert.Contains("Dr.Anita Menon ( Cardiology ) 20/12/2026 , 10:30 AM City Hospital ", page)
         ' a registered patient pays the appointment amount less the registration fee
@@ -38,6 +38,14 @@ Public Class PageTests
     <Fact>
     Public Sub NewPatientPaysTheWholeAmount()
         Assert.Contains("Amount to pay: 500.00 ", Text(GetPage(SignedInClient(), "1002")))
+    End Sub
+
+    <Fact>
+    Public Sub ShowsOnlyABookingOfTheSignedInUser()
+        ' signed in as portal user 8, the link of user 7's booking shows neither the booking nor user 7's details
+        Assert.DoesNotContain("ravi", Text(GetPage(SignedInClient(), "1001", "8")).ToLower())
+        ' a booking number that matches no booking still loads the page
+        Assert.Contains("I Confirm my appointment", Text(GetPage(SignedInClient(), "9999")))
     End Sub
 
     <Fact>
