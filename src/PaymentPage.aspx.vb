@@ -82,9 +82,8 @@ Public Class PP_PaymentPage
         Dim DtTable As DataTable = psource.UserDetails(Val(PunSlno))
 
         Dim dt As DataTable = New AppointmentBLL().GetAppointmentInfo(bkslno, hosCode, PunSlno, "S")
-        Dim hospitalSettings As New HospitalSettingsDto
         Dim settings As New SettingsBLL()
-        hospitalSettings = settings.GetHospitalSettings()
+        Dim hospitalSettings As HospitalSettingsDto = settings.GetHospitalSettings()
         If hospitalSettings.AppointmentMode = 0 Then
             AppType = "S"
         Else
@@ -188,9 +187,7 @@ Public Class PP_PaymentPage
     End Sub
 
     Public Shared Function Generatehash512(ByVal text As String) As String
-        Dim message As String = text
         Dim messageBytes As Byte() = Encoding.UTF8.GetBytes(text)
-        Dim byte2String = New UnicodeEncoding()
         Dim hashValue As Byte()
         Dim sha512Hasher = New SHA512Managed()
         Dim hashString As String = ""
@@ -245,14 +242,14 @@ Public Class PP_PaymentPage
             Dim TxnId As String = hosCode + "_" + ViewState("Bkslno").ToString
 
             hash_string = APMERCHANTKEY & _
-                          "|" & TxnId.ToString & _
+                          "|" & TxnId & _
                           "|" & amt & _
                           "|" & productinfo & _
                           "|" & ViewState("PatientName").ToString & _
                           "|" & ViewState("PatientEmail").ToString & _
                           "|||||||||||" & HashKey
 
-            Dim RetHash = Generatehash512(hash_string).ToLower()
+            Dim RetHash = Generatehash512(hash_string)
             If RetHash <> "" Then
                 Dim values As Dictionary(Of String, String) = New Dictionary(Of String, String)()
                 values.Add("hash", RetHash)
@@ -297,18 +294,14 @@ Public Class PP_PaymentPage
 
     Private Sub PrePareFormPostNew()
         Try
-            Dim APMERCHANTKEY, FailureURL, SuccessURl, HashKey, AppSource, ServiceProvider As String
+            Dim FailureURL, SuccessURl As String
 
             Dim gw As New Cylaza.Mediware.PaymentGateways.PaymentGateways()
             Dim objPgateway As PayGatewayDto = New PayGatewayDto()
             Dim objPayClass As PaymentInfo = New PaymentInfo()
             Dim ReqString As String = ""
-            APMERCHANTKEY = ""
             FailureURL = ""
             SuccessURl = ""
-            HashKey = ""
-            AppSource = ""
-            ServiceProvider = ""
 
 
             ' Code to get Gateway Property
@@ -357,7 +350,6 @@ Public Class PP_PaymentPage
     End Sub
 
     Protected Sub btnPay_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPay.ServerClick
-        Dim gw As New Cylaza.Mediware.PaymentGateways.PaymentGateways()
         PrePareFormPostNew()
 
     End Sub
