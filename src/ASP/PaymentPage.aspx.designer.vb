@@ -26,8 +26,7 @@ Namespace ASP
 
         Protected Overrides ReadOnly Property SupportAutoEvents As Boolean
             Get
-                Dim result As Boolean = False
-                Return result
+                Return False
             End Get
         End Property
 
@@ -371,8 +370,7 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Public Overrides Function GetTypeHashCode() As Integer
-            Dim result As Integer = 314845294
-            Return result
+            Return 314845294
         End Function
 
         <DebuggerNonUserCode()>
