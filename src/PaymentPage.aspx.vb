@@ -79,7 +79,7 @@ Public Class PP_PaymentPage
 
         ' Get appointment mode
         Dim psource As New PortalUserBLL
-        Dim DtTable As DataTable = psource.UserDetails(Val(PunSlno))
+        Dim UserTable As DataTable = psource.UserDetails(Val(PunSlno))
 
         Dim dt As DataTable = New AppointmentBLL().GetAppointmentInfo(bkslno, hosCode, PunSlno, "S")
         Dim settings As New SettingsBLL()
@@ -165,17 +165,17 @@ Public Class PP_PaymentPage
 
             AppTime = AppTime + " " + AppToken
         End If
-        If DtTable.Rows.Count > 0 Then
-            If Not IsDBNull(DtTable.Rows(0)("PUC_EMAIL")) Then
-                PatientEmail = StrConv(DtTable.Rows(0)("PUC_EMAIL"), VbStrConv.Lowercase)
+        If UserTable.Rows.Count > 0 Then
+            If Not IsDBNull(UserTable.Rows(0)("PUC_EMAIL")) Then
+                PatientEmail = StrConv(UserTable.Rows(0)("PUC_EMAIL"), VbStrConv.Lowercase)
             Else
                 PatientEmail = ""
             End If
 
             ViewState("PatientEmail") = PatientEmail
 
-            If Not IsDBNull(DtTable.Rows(0)("PUC_MOBILE")) Then
-                PatientContact = DtTable.Rows(0)("PUC_MOBILE")
+            If Not IsDBNull(UserTable.Rows(0)("PUC_MOBILE")) Then
+                PatientContact = UserTable.Rows(0)("PUC_MOBILE")
             Else
                 PatientContact = ""
             End If
@@ -227,12 +227,12 @@ Public Class PP_PaymentPage
             End If
 
             Dim hash_string As String = ""
-            Dim sau As String
+            Dim PageUrl As String
 
-            sau = Request.Url.AbsoluteUri
-            sau = sau.Split("?")(0)
-            SuccessURl = sau.Replace("PaymentPage.aspx", SuccessURl)
-            FailureURL = sau.Replace("PaymentPage.aspx", FailureURL)
+            PageUrl = Request.Url.AbsoluteUri
+            PageUrl = PageUrl.Split("?")(0)
+            SuccessURl = PageUrl.Replace("PaymentPage.aspx", SuccessURl)
+            FailureURL = PageUrl.Replace("PaymentPage.aspx", FailureURL)
 
             Dim payAmount As Decimal = System.Convert.ToDecimal(ViewState("Amount").ToString())
             Dim amt As String = payAmount.ToString("g29")
